@@ -93,10 +93,7 @@ Public Class frmMain
 
         ' TrueType lines are indented to X = 80 and stacked by the height each call returns.
         X = 80
-        ' "/" is floating-point division in VB, so H / 2 becomes a Double and Y is rounded back to
-        ' an Integer with banker's rounding. For example, Y = 100 and H = 25 gives 112.5, which is
-        ' stored as 112.
-        Y = Y + (H / 2)
+        Y = Y + H
         H = SampleAPI.PrintTrueFont(X, Y, "Arial", 10, "Member Number : 452331949", False, 0, True, False)
         Y = Y + H
         H = SampleAPI.PrintTrueFont(X, Y, "Arial", 10, "HAVE A NICE DAY!", False, 0, True, False)
