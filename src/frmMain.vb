@@ -230,9 +230,7 @@ Public Class frmMain
     ''' InterpretASBCommand returns.
     ''' </summary>
     Public Function CallBackServiceMethod(ByVal nStatus As Integer) As Integer
-        Dim nResult As Integer
-        nResult = InterpretASBCommand(nStatus)
-        Return nResult
+        Return InterpretASBCommand(nStatus)
     End Function
 
     Private Sub btnStatus_Get_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStatus_Get.Click
