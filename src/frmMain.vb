@@ -23,7 +23,7 @@ Public Class frmMain
 #Region "Connect/Disconnect"
     Private Sub btnConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnect.Click
         'printerOpen
-        If SampleAPI.ConnectPrinter((txtPrinterName.Text.Trim())) = True Then
+        If SampleAPI.ConnectPrinter(txtPrinterName.Text.Trim()) = True Then
             EnableCtrls(True)
         End If
     End Sub
